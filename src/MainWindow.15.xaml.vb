@@ -1,0 +1,30 @@
+Imports System.IO.Ports
+Imports System.ComponentModel
+Imports System.Windows.Threading
+Imports System.Windows
+Imports System.Windows.Controls
+Partial Public Class MainWindow
+    Inherits Window
+
+    Private Sub Button_Clipboard_Click(sender As Object, e As RoutedEventArgs) Handles Button_Clipboard.Click 'Clipboard
+        ' SetText throws if another process holds the clipboard open; the label and timer steps
+        ' after it then never run.
+        Clipboard.SetText(TB_Output.Text)
+        LB_Clipboard.Content = "Done"
+        ' A new timer is made on every click, so rapid clicks leave several running at once.
+        ' DispatcherTimer ticks on the UI thread, so Timer_Tick may update controls directly.
+        Dim timer As New DispatcherTimer
+        timer.Interval = TimeSpan.FromSeconds(2)
+        AddHandler timer.Tick, AddressOf Timer_Tick
+        timer.Start()
+    End Sub
+
+    ''' <summary>
+    ''' Under the default OnLastWindowClose shutdown mode, a glyph window left open would keep the
+    ''' process alive after the main window closes.
+    ''' </summary>
+    Private Sub Window_Closing(sender As Object, e As CancelEventArgs)
+        ' The glyph window may never have been opened.
+        If GlyphWindow IsNot Nothing Then GlyphWindow.Close()
+    End Sub
+End Class
