@@ -19,6 +19,11 @@ Partial Public Class MainWindow
         timer.Start()
     End Sub
 
+    Private Sub Timer_Tick(sender As Object, e As EventArgs)
+        LB_Clipboard.Content = ""
+        CType(sender, DispatcherTimer).Stop()
+    End Sub
+
     ''' <summary>
     ''' Under the default OnLastWindowClose shutdown mode, a glyph window left open would keep the
     ''' process alive after the main window closes.
