@@ -304,6 +304,9 @@ Partial Public Class MainWindow
     End Sub
 
     Public Sub CB_TFT_COM_SelectionHandle()
+        ' ST7796S resets its pins before the layout and speed strings below are set, so the reset
+        ' doesn't undo them.
+        If CB_TFT_IC.SelectedItem = "ST7796S" Then ResetTftCom()
 
         ' In the serial modes the parallel data pin boxes are hidden. The B11_B10_B3 and B4 boxes
         ' are widened to 300 and reused for the slow and fast command strings.
@@ -400,10 +403,7 @@ Partial Public Class MainWindow
                 Case "ST7796S"
                     TftComText = "$define TFT_COM              " & CB_TFT_COM.SelectedItem & vbNewLine
                     If CB_TFT_COM.SelectedItem = "SPI_SW" Or CB_TFT_COM.SelectedItem = "SPI_1" Or CB_TFT_COM.SelectedItem = "SPI_2" Then
-                        ' Pin labels and states are reset first, then set again for SPI. TFT_COM
-                        ' is written again after the reset.
-                        ResetTftCom()
-                        TftComText = "$define TFT_COM              " & CB_TFT_COM.SelectedItem & vbNewLine
+                        ' Pin labels and states were reset at the top, and are set again for SPI.
                         '<RST> TFT-RST
                         LB_TFT_RST.Content = "TFT-RST"
                         TB_TFT_RST.IsEnabled = True
@@ -452,6 +452,10 @@ Partial Public Class MainWindow
                                 SetPAR_16b()
                         End Select
                     End If
+                    ' Memory, SD card, sprite and font includes follow the bus as well.
+                    SetST7796SBusIncludes()
+                    If SndFontUsed > 0 Then SetSndFontSystemIncludeIcSpecific()
+                    If BdfFontUsed > 0 Then SetBdfFontSystemIncludeIcSpecific()
             End Select
         End If
         ' The output is rebuilt even when no chip is selected, so the visibility and field changes

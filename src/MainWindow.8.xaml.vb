@@ -203,7 +203,7 @@ Partial Public Class MainWindow
         End If
 
         ' This selects by value rather than by index, because both bus lists start with SPI_SW.
-        ' The two Select blocks below therefore take the SPI branch after this line.
+        ' The Select block below and SetST7796SBusIncludes therefore take the SPI branch.
         CB_TFT_COM.SelectedItem = "SPI_SW"
         TftComText = "$define TFT_COM              " & CB_TFT_COM.SelectedItem & vbCrLf
 
@@ -245,6 +245,14 @@ Partial Public Class MainWindow
                 TftIncludeText &= "Include                      ""TftLib\Shapes\Shapes_PAR_V1.inc""" & vbCrLf
         End Select
 
+        SetST7796SBusIncludes()
+        TftScreenUpdate()
+    End Sub
+
+    ''' <summary>
+    ''' Sets ST7796S's memory, SD card and sprite includes for the bus selected in CB_TFT_COM.
+    ''' </summary>
+    Public Sub SetST7796SBusIncludes()
         Select Case CB_TFT_COM.SelectedItem
             Case "SPI_SW", "SPI_1", "SPI_2"
                 'Memory Section Settins
@@ -263,8 +271,8 @@ Partial Public Class MainWindow
             Case Else
                 'Memory Section Settins
                 If CB_MEM_MAIN.SelectedItem <> "NOT_USED" Then
-                    ' Parallel buses take Memory_PAR_V4, plus Flash_PAR_V2 when FLASH is chosen.
-                    MemoryDeviceIncludeText = "Include                      ""TftLib\Memory\Memory_PAR_V4.inc""" & vbCrLf
+                    ' Parallel buses take Memory_PAR_V1, plus Flash_PAR_V2 when FLASH is chosen.
+                    MemoryDeviceIncludeText = "Include                      ""TftLib\Memory\Memory_PAR_V1.inc""" & vbCrLf
                     If CB_MEM_MAIN.SelectedItem = "FLASH" Then
                         MemoryDeviceIncludeText &= "Include                      ""TftLib\Memory\Flash_PAR_V2.inc""" & vbCrLf
                     End If
@@ -277,8 +285,6 @@ Partial Public Class MainWindow
                 HandleSpriteSelectionChange()
 
         End Select
-
-        TftScreenUpdate()
     End Sub
 
     ''' <summary>

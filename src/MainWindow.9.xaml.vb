@@ -261,23 +261,21 @@ Partial Public Class MainWindow
     Public Sub CB_MCU_SelectionHandle()
 
 
-        ' With MCU index 0 the PAR_16b bus is not offered. This relies on the bus list order:
-        ' PAR_2x8b at index 3 and PAR_16b at index 4, present only when the list holds 5 items.
+        ' With MCU index 0 the PAR_16b bus is not offered. PAR_16b and PAR_2x8b are found by
+        ' value, since the bus lists of these chips differ in length and order.
         If CB_MCU.SelectedIndex = 0 Then
             MCUText = "'================ MCU =======================" & vbCrLf
             MCUText &= "$define McuType              0" & vbCrLf
 
             Select Case CB_TFT_IC.SelectedItem
                 Case "ILI9225B", "ILI9486", "NT35510", "ST7796S"
-                    ' Checking the count first makes repeated calls harmless. Without it,
-                    ' RemoveAt(4) would throw or remove a different entry once PAR_16b is already
-                    ' gone.
-                    If CB_TFT_COM.Items.Count = 5 Then
+                    ' Checking for PAR_16b first makes repeated calls harmless.
+                    If CB_TFT_COM.Items.Contains("PAR_16b") Then
                         If CB_TFT_COM.SelectedItem = "PAR_16b" Then
                             ResetTftCom()
                             ' Moves the selection off PAR_16b before that item is removed, so the
                             ' combo box is not left without a selection.
-                            CB_TFT_COM.SelectedIndex = 3 'PAR_2x8b
+                            CB_TFT_COM.SelectedItem = "PAR_2x8b"
                             ' Reset the text box content control this way.
                             SetPAR_2x8b()
                             ' Rewrites the define from the new selection, so PAR_2x8b is written
@@ -285,7 +283,7 @@ Partial Public Class MainWindow
                             TftComText = "$define TFT_COM              " & CB_TFT_COM.SelectedItem & vbCrLf
                         End If
                         ' Removal happens after the selection change for the reason given above.
-                        CB_TFT_COM.Items.RemoveAt(4) 'Remove PAR_16b
+                        CB_TFT_COM.Items.Remove("PAR_16b")
                     End If
 
             End Select
@@ -297,11 +295,10 @@ Partial Public Class MainWindow
                 Case "ILI9225B", "ILI9486", "NT35510", "ST7796S"
                     Select Case CB_TFT_COM.SelectedItem
                         ' PAR_16b is added back only while a parallel bus is selected. With an SPI
-                        ' bus selected the list stays at 4 items until a later call.
+                        ' bus selected the list stays without it until a later call.
                         Case "PAR_FSW", "PAR_HSW", "PAR_LSW", "PAR_2x8b"
-                            If CB_TFT_COM.Items.Count = 4 Then
-                                ' Add appends the item, which puts it back at index 4 where
-                                ' RemoveAt(4) expects it.
+                            If Not CB_TFT_COM.Items.Contains("PAR_16b") Then
+                                ' Add appends the item, which puts it back at the end of the list.
                                 CB_TFT_COM.Items.Add("PAR_16b")
                             End If
                     End Select
