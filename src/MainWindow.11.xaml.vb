@@ -163,8 +163,8 @@ Partial Public Class MainWindow
                     TB_Font_H_Space.Text = SndMaxWidth
                     TB_Font_H_Space_Text = "$define FontMaxSpace         " & TB_Font_H_Space.Text & vbCrLf
                 End If
-                UpdateTextBoxOutputText()
             End If
+            UpdateTextBoxOutputText()
         End If
     End Sub
     Private Sub TB_Font_H_Space_TextChanged(sender As Object, e As TextChangedEventArgs) Handles TB_Font_H_Space.TextChanged

@@ -158,8 +158,8 @@ Partial Public Class MainWindow
 					BdfFontUsed -= 1
 					BdfFontAddedArray(CB_Font_BDF.SelectedIndex) = 0
 				End If
-				UpdateTextBoxOutputText()
 			End If
+			UpdateTextBoxOutputText()
 		End If
 	End Sub
 
