@@ -178,6 +178,7 @@ Partial Public Class MainWindow
                 ' ending in .ini get it appended.
                 If Not fullpath.ToLower.EndsWith(".ini") Then
                     fullpath = fullpath & ".ini"
+                    filename = filename & ".ini"
                 End If
                 ' Encoding.UTF8 writes a byte order mark at the start of the file. The open path
                 ' reads with the same encoding.
@@ -311,7 +312,7 @@ Partial Public Class MainWindow
                 ' so after an open it holds the file content rather than a built profile.
                 SaveProfileText = IniContent
                 ' TB_Output is disabled while the profile is applied, then enabled again before
-                ' the output text is rebuilt once.
+                ' the output text is rebuilt once, or in the Catch.
                 TB_Output.IsEnabled = False
                 Call ReadandApplyProfile()
                 TB_Output.IsEnabled = True
@@ -320,6 +321,7 @@ Partial Public Class MainWindow
                 FileOpened = False
             Catch ex As Exception
                 FileOpened = False
+                TB_Output.IsEnabled = True
                 MessageBox.Show("Error opening file: " & ex.Message, "Open Error", MessageBoxButton.OK, MessageBoxImage.Error)
             End Try
         End If

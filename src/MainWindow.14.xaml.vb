@@ -527,9 +527,9 @@ Partial Public Class MainWindow
                         ' The file name must equal an item's text. The resulting SelectedIndex is
                         ' used as the slot in all the per-font arrays below.
                         CB_Font_SND.SelectedItem = fontName
-                        ' Fonts are only registered when TftUsed is 1. Otherwise the selection
-                        ' changes but no define text is built.
-                        If TftUsed = 1 Then
+                        ' Fonts are only registered when TftUsed is 1 and the name is in the
+                        ' list. Otherwise no define text is built.
+                        If TftUsed = 1 AndAlso CB_Font_SND.Items.Contains(fontName) Then
                             ' Index 0 resets the whole SND set instead of adding a font.
                             If CB_Font_SND.SelectedIndex = 0 Then
                                 ResetFontSnd()
@@ -584,7 +584,7 @@ Partial Public Class MainWindow
                         End If
                     ElseIf fontType = "BDF" Then
                         CB_Font_BDF.SelectedItem = fontName
-                        If TftUsed = 1 Then
+                        If TftUsed = 1 AndAlso CB_Font_BDF.Items.Contains(fontName) Then
                             If CB_Font_BDF.SelectedIndex = 0 Then
                                 ResetFontBdf()
                             Else

@@ -7,9 +7,14 @@ Partial Public Class MainWindow
     Inherits Window
 
     Private Sub Button_Clipboard_Click(sender As Object, e As RoutedEventArgs) Handles Button_Clipboard.Click 'Clipboard
-        ' SetText throws if another process holds the clipboard open; the label and timer steps
-        ' after it then never run.
-        Clipboard.SetText(TB_Output.Text)
+        ' SetText throws if another process holds the clipboard open; the error is shown and the
+        ' label and timer steps are skipped.
+        Try
+            Clipboard.SetText(TB_Output.Text)
+        Catch ex As Exception
+            MessageBox.Show("Error copying to clipboard: " & ex.Message, "Clipboard Error", MessageBoxButton.OK, MessageBoxImage.Error)
+            Exit Sub
+        End Try
         LB_Clipboard.Content = "Done"
         ' A new timer is made on every click, so rapid clicks leave several running at once.
         ' DispatcherTimer ticks on the UI thread, so Timer_Tick may update controls directly.
