@@ -15,7 +15,7 @@ Partial Public Class MainWindow
     ''' header and "SDCardUsed 0" stay, and all other SD fragments are emptied. Any higher index
     ''' starts the SD options over at their defaults.
     ''' </summary>
-    Public Sub CB_SD_Card_SelectionHAndle()
+    Public Sub CB_SD_Card_SelectionHandle()
         If CB_SD_Card.SelectedIndex = 0 Then
             SdCardText = "'================ SD CARD ===================" & vbCrLf
             SdCardText += "$define SDCardUsed           0" & vbCrLf

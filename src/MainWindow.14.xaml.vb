@@ -11,7 +11,7 @@ Partial Public Class MainWindow
     ''' runs before the next line is read, so a later line sees the state the earlier ones left.
     ''' Lines with no known key that are not Include lines are ignored.
     ''' </summary>
-    Public Sub ReadandApplyProfile()
+    Public Sub ReadAndApplyProfile()
         ' Lines must be separated by Environment.NewLine. A profile using any other line break
         ' arrives as one long line, and only its first matching key is applied. Blank lines are
         ' dropped.
@@ -58,7 +58,7 @@ Partial Public Class MainWindow
                     Next
                     ' Runs even when no item matched. In that case the previous selection stays
                     ' and the handler acts on it.
-                    CB_TFT_IC_SelectioHandle()
+                    CB_TFT_IC_SelectionHandle()
                 End If
 
 
@@ -327,7 +327,7 @@ Partial Public Class MainWindow
                 Dim match = Regex.Match(line, "=\s*(-?\d+)")
                 If match.Success Then
                     CB_SD_Card.SelectedIndex = Integer.Parse(match.Groups(1).Value)
-                    CB_SD_Card_SelectionHAndle()
+                    CB_SD_Card_SelectionHandle()
                 End If
 
             ElseIf line.Contains("CB_SD_FAT") Then

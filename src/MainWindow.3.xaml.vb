@@ -139,13 +139,13 @@ Partial Public Class MainWindow
     End Sub
 
     Private Sub CB_TFT_IC_SelectionChanged(sender As Object, e As SelectionChangedEventArgs) Handles CB_TFT_IC.SelectionChanged
-        CB_TFT_IC_SelectioHandle()
+        CB_TFT_IC_SelectionHandle()
     End Sub
 
     ''' <summary>
     ''' Also callable directly. It reads only the combo's current state, never the event arguments.
     ''' </summary>
-    Public Sub CB_TFT_IC_SelectioHandle()
+    Public Sub CB_TFT_IC_SelectionHandle()
         ' SelectedIndex is -1 when nothing is selected, for example after the item list is
         ' cleared. No fragment is touched in that case.
         If (CB_TFT_IC.SelectedIndex > -1) Then

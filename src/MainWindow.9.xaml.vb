@@ -485,7 +485,7 @@ Partial Public Class MainWindow
     End Sub
 
     Private Sub CB_SD_Card_SelectionChanged(sender As Object, e As Controls.SelectionChangedEventArgs) Handles CB_SD_Card.SelectionChanged
-        CB_SD_Card_SelectionHAndle()
+        CB_SD_Card_SelectionHandle()
     End Sub
 
 End Class
