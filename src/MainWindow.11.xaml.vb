@@ -225,19 +225,19 @@ Partial Public Class MainWindow
             Exit Sub
         End If
 
-        Dim pixelPattern As String = "FontSndSpace.*?=(\d+)"
-        Dim spacePattern As String = "FontSndPixels.*?=(\d+)"
+        Dim spacePattern As String = "FontSndSpace.*?=(\d+)"
+        Dim pixelPattern As String = "FontSndPixels.*?=(\d+)"
         ' Spaces are stripped before matching, so "Symbol FontSndPixels = 16" and
         ' "FontSndPixels=16" both match. A later matching line overwrites an earlier one.
         For Each line As String In File.ReadLines(filePath)
             Dim cleanedLine As String = line.Replace(" ", "") ' Remove all spaces
             ' Check for FontSndSpace
-            Dim matchSpace As Match = Regex.Match(cleanedLine, pixelPattern)
+            Dim matchSpace As Match = Regex.Match(cleanedLine, spacePattern)
             If matchSpace.Success Then
                 space = Integer.Parse(matchSpace.Groups(1).Value)
             End If
             ' Check for FontSndPixels
-            Dim matchPixels As Match = Regex.Match(cleanedLine, spacePattern)
+            Dim matchPixels As Match = Regex.Match(cleanedLine, pixelPattern)
             If matchPixels.Success Then
                 pixels = Integer.Parse(matchPixels.Groups(1).Value)
             End If
@@ -288,16 +288,16 @@ Partial Public Class MainWindow
     Sub GetSndFonts()
         Dim fontDirectory As String = Path.Combine(Directory.GetCurrentDirectory(), "Fonts\SND")
         If Directory.Exists(fontDirectory) Then
-            Dim allSncFiles As String() = Directory.GetFiles(fontDirectory, "*.inc")
+            Dim allSndFiles As String() = Directory.GetFiles(fontDirectory, "*.inc")
             ' SND.inc is the shared include added by SetSndFontSystemIncludeIcSpecific, so it is
             ' not offered as a font.
-            Dim filteredSncFiles As List(Of String) = allSncFiles.Where(Function(f) Not Path.GetFileName(f).Equals("SND.inc", StringComparison.OrdinalIgnoreCase)).ToList()
+            Dim filteredSndFiles As List(Of String) = allSndFiles.Where(Function(f) Not Path.GetFileName(f).Equals("SND.inc", StringComparison.OrdinalIgnoreCase)).ToList()
             ' Separate files that match the pattern from the rest
-            Dim matchedFiles As List(Of String) = filteredSncFiles.
+            Dim matchedFiles As List(Of String) = filteredSndFiles.
                 Where(Function(f) Regex.IsMatch(Path.GetFileName(f), "^F[0-9]{1,3}_")).
                 OrderBy(Function(f) Integer.Parse(Regex.Match(Path.GetFileName(f), "^F(\d+)_").Groups(1).Value)).
                 ToList()
-            Dim remainingFiles As List(Of String) = filteredSncFiles.Except(matchedFiles).ToList()
+            Dim remainingFiles As List(Of String) = filteredSndFiles.Except(matchedFiles).ToList()
             ' Add sorted files to combo box
             For Each filePath As String In matchedFiles
                 CB_Font_SND.Items.Add(Path.GetFileName(filePath))
@@ -534,8 +534,8 @@ Partial Public Class MainWindow
         GlyphWindow.Content = viewer
 
         ' Determine if window should take the TFT size
-        Dim faW As Double = bmp.PixelWidth
-        Dim faH As Double = bmp.PixelHeight
+        Dim bitmapWidth As Double = bmp.PixelWidth
+        Dim bitmapHeight As Double = bmp.PixelHeight
         ' IsChecked can be Nothing. The nullable result is then treated as False by If.
         Dim shouldFit As Boolean? = Cb_Preview.IsChecked AndAlso Not String.IsNullOrWhiteSpace(TB_TFT_Width.Text)
         If shouldFit AndAlso Not String.IsNullOrWhiteSpace(TB_TFT_Height.Text) Then
@@ -545,8 +545,8 @@ Partial Public Class MainWindow
         Else
             ' Still enforce minimum of 480 if not fitting
             ' Set minimum width/height
-            GlyphWindow.Width = Math.Max(480, Math.Min(600, faW))
-            GlyphWindow.Height = Math.Max(480, Math.Min(600, faH))
+            GlyphWindow.Width = Math.Max(480, Math.Min(600, bitmapWidth))
+            GlyphWindow.Height = Math.Max(480, Math.Min(600, bitmapHeight))
         End If
         ' Show window if not already visible
         If Not GlyphWindow.IsVisible Then
