@@ -103,9 +103,6 @@ Partial Public Class MainWindow
 
             DisplayGlyphs()
         ElseIf Not FileOpened AndAlso CB_Font_SND.SelectedIndex > 0 Then
-            ' VB code
-            Dim filename As String = CB_Font_SND.SelectedItem?.ToString()
-            Dim filePath = Path.Combine(Directory.GetCurrentDirectory(), "Fonts\SND", filename)
             DisplayGlyphs()
         Else
             ' Index 0 or any other case closes the preview.
@@ -540,8 +537,8 @@ Partial Public Class MainWindow
         Dim shouldFit As Boolean? = Cb_Preview.IsChecked AndAlso Not String.IsNullOrWhiteSpace(TB_TFT_Width.Text)
         If shouldFit AndAlso Not String.IsNullOrWhiteSpace(TB_TFT_Height.Text) Then
             ' Set window size if fitting
-            GlyphWindow.Width = Math.Max(Integer.Parse(TB_TFT_Width.Text), Integer.Parse(TB_TFT_Width.Text))
-            GlyphWindow.Height = Math.Max(Integer.Parse(TB_TFT_Height.Text), Integer.Parse(TB_TFT_Height.Text))
+            GlyphWindow.Width = Integer.Parse(TB_TFT_Width.Text)
+            GlyphWindow.Height = Integer.Parse(TB_TFT_Height.Text)
         Else
             ' Still enforce minimum of 480 if not fitting
             ' Set minimum width/height

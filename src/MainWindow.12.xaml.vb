@@ -105,11 +105,6 @@ Partial Public Class MainWindow
 			End If
 			DisplayBdfFont() '#CA01
 		ElseIf (FileOpened = False) AndAlso CB_Font_BDF.SelectedIndex > 0 Then
-			' Get the selected item's text
-			Dim CB_Font_BDF_Selection As String = CB_Font_BDF.SelectedItem?.ToString()
-
-			' Get the full path of the selected item
-			Dim bdfFile As String = Path.Combine(Directory.GetCurrentDirectory(), "Fonts\BDF", CB_Font_BDF_Selection)
 			DisplayBdfFont()
 		Else
 			' Reached for index 0, for no selection, or for a change made from code while
@@ -496,7 +491,6 @@ Partial Public Class MainWindow
 
 			' Almacenar posiciones iniciales de la fila actual
 			Dim rowStartX As Integer = currentX
-			Dim rowStartY As Integer = currentY
 
 			' Bucle para generar cada glyph y agregarla al bitmap
 			For i As Integer = 0 To charactersNumber - 1

@@ -307,10 +307,9 @@ Partial Public Class MainWindow
                 FileOpened = True
                 Dim fullpath As String = dialog.FileName
                 Dim filename As String = IO.Path.GetFileName(fullpath)
-                Dim IniContent As String = IO.File.ReadAllText(fullpath, System.Text.Encoding.UTF8)
                 ' The loaded text replaces SaveProfileText before ReadAndApplyProfile is called,
                 ' so after an open it holds the file content rather than a built profile.
-                SaveProfileText = IniContent
+                SaveProfileText = IO.File.ReadAllText(fullpath, System.Text.Encoding.UTF8)
                 ' TB_Output is disabled while the profile is applied, then enabled again before
                 ' the output text is rebuilt once, or in the Catch.
                 TB_Output.IsEnabled = False

@@ -45,19 +45,17 @@ Partial Public Class MainWindow
         ' Double.ToString drops trailing zeros, so a version of 1.10 would show as "1.1" in the
         ' title.
         Title = "TFT_Graphic_Lib " & version.ToString
-        ' The string "True" is converted to Boolean at run time by Visual Basic's implicit
-        ' conversion. Any text other than "True" or "False" would throw InvalidCastException here.
-        Button_Open.IsHitTestVisible = "True"
+        Button_Open.IsHitTestVisible = True
         ' Alpha 255 makes the brush fully opaque. Each button gets its own new brush instance with
         ' the same RGB 162, 108, 13.
         Button_Open.Background = New System.Windows.Media.SolidColorBrush(System.Windows.Media.Color.FromArgb(255, 162, 108, 13))
-        Button_Save.IsHitTestVisible = "True"
+        Button_Save.IsHitTestVisible = True
         Button_Save.Background = New System.Windows.Media.SolidColorBrush(System.Windows.Media.Color.FromArgb(255, 162, 108, 13))
-        Button_Font_Add_SND.IsHitTestVisible = "True"
+        Button_Font_Add_SND.IsHitTestVisible = True
         Button_Font_Add_SND.Background = New System.Windows.Media.SolidColorBrush(System.Windows.Media.Color.FromArgb(255, 162, 108, 13))
-        Button_Font_Add_BDF.IsHitTestVisible = "True"
+        Button_Font_Add_BDF.IsHitTestVisible = True
         Button_Font_Add_BDF.Background = New System.Windows.Media.SolidColorBrush(System.Windows.Media.Color.FromArgb(255, 162, 108, 13))
-        Button_Clipboard.IsHitTestVisible = "True"
+        Button_Clipboard.IsHitTestVisible = True
         Button_Clipboard.Background = New System.Windows.Media.SolidColorBrush(System.Windows.Media.Color.FromArgb(255, 162, 108, 13))
 
         ' Define button tooltips dictionary

@@ -21,21 +21,21 @@ Partial Public Class MainWindow
                     ' Trimmed and upper-cased, padded so values line up in one column, and ended
                     ' with CR LF. For example, " pa4 " gives "$define TFT_RESET            PA4".
                     ' Empty text still yields a define with no value.
-                    TB_TFT_RST_Text = "$define TFT_RESET            " & TB_TFT_RST.Text.Trim.ToUpper & Chr(13) & Chr(10)
+                    TB_TFT_RST_Text = "$define TFT_RESET            " & TB_TFT_RST.Text.Trim.ToUpper & vbCrLf
                     UpdateTextBoxOutputText()
                     Return
                 Case "ILI9225B", "ILI9486", "NT35510"
-                    TB_TFT_RST_Text = "$define TFT_RESET            " & TB_TFT_RST.Text.Trim.ToUpper & Chr(13) & Chr(10)
+                    TB_TFT_RST_Text = "$define TFT_RESET            " & TB_TFT_RST.Text.Trim.ToUpper & vbCrLf
                     UpdateTextBoxOutputText()
                     Return
                 Case "ST7796S"
                     Select Case CB_TFT_COM.SelectedItem
                         Case "SPI_SW", "SPI_1", "SPI_2"
-                            TB_TFT_RST_Text = "$define TFT_RESET            " & TB_TFT_RST.Text.Trim.ToUpper & Chr(13) & Chr(10)
+                            TB_TFT_RST_Text = "$define TFT_RESET            " & TB_TFT_RST.Text.Trim.ToUpper & vbCrLf
                             UpdateTextBoxOutputText()
                             Return
                         Case Else
-                            TB_TFT_RST_Text = "$define TFT_RESET            " & TB_TFT_RST.Text.Trim.ToUpper & Chr(13) & Chr(10)
+                            TB_TFT_RST_Text = "$define TFT_RESET            " & TB_TFT_RST.Text.Trim.ToUpper & vbCrLf
                             UpdateTextBoxOutputText()
                             Return
                     End Select
@@ -47,21 +47,21 @@ Partial Public Class MainWindow
         If CB_TFT_IC.SelectedIndex > -1 AndAlso CB_TFT_COM.SelectedIndex > -1 Then
             Select Case CB_TFT_IC.SelectedItem
                 Case "GC9A01", "GC9D01", "GC9107", "GC9307", "GC9203", "ILI9225", "ILI9342", "NV3007", "NV3023B", "NV3030B", "ST7735", "ST7735S", "ST7789", "ST7789V", "ILI9341", "ILI9488", "JD9853"
-                    TB_TFT_CS_Text = "$define TFT_CS               " & TB_TFT_CS.Text.Trim.ToUpper & Chr(13) & Chr(10)
+                    TB_TFT_CS_Text = "$define TFT_CS               " & TB_TFT_CS.Text.Trim.ToUpper & vbCrLf
                     UpdateTextBoxOutputText()
                     Return
                 Case "ILI9225B", "ILI9486", "NT35510"
-                    TB_TFT_CS_Text = "$define TFT_CS               " & TB_TFT_CS.Text.Trim.ToUpper & Chr(13) & Chr(10)
+                    TB_TFT_CS_Text = "$define TFT_CS               " & TB_TFT_CS.Text.Trim.ToUpper & vbCrLf
                     UpdateTextBoxOutputText()
                     Return
                 Case "ST7796S"
                     Select Case CB_TFT_COM.SelectedItem
                         Case "SPI_SW", "SPI_1", "SPI_2"
-                            TB_TFT_CS_Text = "$define TFT_CS               " & TB_TFT_CS.Text.Trim.ToUpper & Chr(13) & Chr(10)
+                            TB_TFT_CS_Text = "$define TFT_CS               " & TB_TFT_CS.Text.Trim.ToUpper & vbCrLf
                             UpdateTextBoxOutputText()
                             Return
                         Case Else
-                            TB_TFT_CS_Text = "$define TFT_CS               " & TB_TFT_CS.Text.Trim.ToUpper & Chr(13) & Chr(10)
+                            TB_TFT_CS_Text = "$define TFT_CS               " & TB_TFT_CS.Text.Trim.ToUpper & vbCrLf
                             UpdateTextBoxOutputText()
                             Return
                     End Select
@@ -73,21 +73,21 @@ Partial Public Class MainWindow
         If CB_TFT_IC.SelectedIndex > -1 AndAlso CB_TFT_COM.SelectedIndex > -1 Then
             Select Case CB_TFT_IC.SelectedItem
                 Case "GC9A01", "GC9D01", "GC9107", "GC9307", "GC9203", "ILI9225", "ILI9342", "NV3007", "NV3023B", "NV3030B", "ST7735", "ST7735S", "ST7789", "ST7789V", "ILI9341", "ILI9488", "JD9853"
-                    TB_TFT_DC_Text = "$define TFT_DC               " & TB_TFT_DC.Text.Trim.ToUpper & Chr(13) & Chr(10)
+                    TB_TFT_DC_Text = "$define TFT_DC               " & TB_TFT_DC.Text.Trim.ToUpper & vbCrLf
                     UpdateTextBoxOutputText()
                     Return
                 Case "ILI9225B", "ILI9486", "NT35510"
-                    TB_TFT_DC_Text = "$define TFT_DC               " & TB_TFT_DC.Text.Trim.ToUpper & Chr(13) & Chr(10)
+                    TB_TFT_DC_Text = "$define TFT_DC               " & TB_TFT_DC.Text.Trim.ToUpper & vbCrLf
                     UpdateTextBoxOutputText()
                     Return
                 Case "ST7796S"
                     Select Case CB_TFT_COM.SelectedItem
                         Case "SPI_SW", "SPI_1", "SPI_2"
-                            TB_TFT_DC_Text = "$define TFT_DC               " & TB_TFT_DC.Text.Trim.ToUpper & Chr(13) & Chr(10)
+                            TB_TFT_DC_Text = "$define TFT_DC               " & TB_TFT_DC.Text.Trim.ToUpper & vbCrLf
                             UpdateTextBoxOutputText()
                             Return
                         Case Else
-                            TB_TFT_DC_Text = "$define TFT_DC               " & TB_TFT_DC.Text.Trim.ToUpper & Chr(13) & Chr(10)
+                            TB_TFT_DC_Text = "$define TFT_DC               " & TB_TFT_DC.Text.Trim.ToUpper & vbCrLf
                             UpdateTextBoxOutputText()
                             Return
                     End Select
@@ -103,24 +103,24 @@ Partial Public Class MainWindow
                     ' read that box's text. The MISO lines always match the MOSI pin for this
                     ' controller group.
                     TB_TFT_MISO_RD.Text = TB_TFT_MOSI_WR.Text
-                    TB_TFT_MOSI_WR_Text = "$define TFT_MOSI             " & TB_TFT_MOSI_WR.Text.Trim.ToUpper & Chr(13) & Chr(10)
+                    TB_TFT_MOSI_WR_Text = "$define TFT_MOSI             " & TB_TFT_MOSI_WR.Text.Trim.ToUpper & vbCrLf
                     ' Adds an underscore-prefixed twin of the define. For example, " pb3" gives
                     ' "$define TFT_MOSI             PB3" and "$define _TFT_MOSI            _PB3".
-                    TB_TFT_MOSI_WR_Text += "$define _TFT_MOSI            _" & TB_TFT_MOSI_WR.Text.Trim.ToUpper & Chr(13) & Chr(10)
-                    TB_TFT_MISO_RD_Text = "$define TFT_MISO             " & TB_TFT_MISO_RD.Text.Trim.ToUpper & Chr(13) & Chr(10)
-                    TB_TFT_MISO_RD_Text += "$define _TFT_MISO            _" & TB_TFT_MISO_RD.Text.Trim.ToUpper & Chr(13) & Chr(10)
+                    TB_TFT_MOSI_WR_Text += "$define _TFT_MOSI            _" & TB_TFT_MOSI_WR.Text.Trim.ToUpper & vbCrLf
+                    TB_TFT_MISO_RD_Text = "$define TFT_MISO             " & TB_TFT_MISO_RD.Text.Trim.ToUpper & vbCrLf
+                    TB_TFT_MISO_RD_Text += "$define _TFT_MISO            _" & TB_TFT_MISO_RD.Text.Trim.ToUpper & vbCrLf
                     UpdateTextBoxOutputText()
                     Return
                 ' These controllers get only the MOSI pair. Any MISO lines already stored are left
                 ' as they were.
                 Case "ILI9341", "ILI9488", "ST7789V"
-                    TB_TFT_MOSI_WR_Text = "$define TFT_MOSI             " & TB_TFT_MOSI_WR.Text.Trim.ToUpper & Chr(13) & Chr(10)
-                    TB_TFT_MOSI_WR_Text += "$define _TFT_MOSI            _" & TB_TFT_MOSI_WR.Text.Trim.ToUpper & Chr(13) & Chr(10)
+                    TB_TFT_MOSI_WR_Text = "$define TFT_MOSI             " & TB_TFT_MOSI_WR.Text.Trim.ToUpper & vbCrLf
+                    TB_TFT_MOSI_WR_Text += "$define _TFT_MOSI            _" & TB_TFT_MOSI_WR.Text.Trim.ToUpper & vbCrLf
                     UpdateTextBoxOutputText()
                     Return
                 ' These controllers take the pin as TFT_WR, with no underscore twin.
                 Case "ILI9225B", "ILI9486", "NT35510"
-                    TB_TFT_MOSI_WR_Text = "$define TFT_WR               " & TB_TFT_MOSI_WR.Text.Trim.ToUpper & Chr(13) & Chr(10)
+                    TB_TFT_MOSI_WR_Text = "$define TFT_WR               " & TB_TFT_MOSI_WR.Text.Trim.ToUpper & vbCrLf
                     UpdateTextBoxOutputText()
                     Return
                 ' ST7796S is the only controller whose output depends on the bus. SPI_SW, SPI_1
@@ -128,12 +128,12 @@ Partial Public Class MainWindow
                 Case "ST7796S"
                     Select Case CB_TFT_COM.SelectedItem
                         Case "SPI_SW", "SPI_1", "SPI_2"
-                            TB_TFT_MOSI_WR_Text = "$define TFT_MOSI             " & TB_TFT_MOSI_WR.Text.Trim.ToUpper & Chr(13) & Chr(10)
-                            TB_TFT_MOSI_WR_Text += "$define _TFT_MOSI            _" & TB_TFT_MOSI_WR.Text.Trim.ToUpper & Chr(13) & Chr(10)
+                            TB_TFT_MOSI_WR_Text = "$define TFT_MOSI             " & TB_TFT_MOSI_WR.Text.Trim.ToUpper & vbCrLf
+                            TB_TFT_MOSI_WR_Text += "$define _TFT_MOSI            _" & TB_TFT_MOSI_WR.Text.Trim.ToUpper & vbCrLf
                             UpdateTextBoxOutputText()
                             Return
                         Case Else
-                            TB_TFT_MOSI_WR_Text = "$define TFT_WR               " & TB_TFT_MOSI_WR.Text.Trim.ToUpper & Chr(13) & Chr(10)
+                            TB_TFT_MOSI_WR_Text = "$define TFT_WR               " & TB_TFT_MOSI_WR.Text.Trim.ToUpper & vbCrLf
                             UpdateTextBoxOutputText()
                             Return
                     End Select

@@ -62,7 +62,6 @@ Partial Public Class MainWindow
         If CB_TFT_IC.SelectedIndex > -1 AndAlso CB_TFT_COM.SelectedIndex > -1 Then
             Select Case CB_TFT_IC.SelectedItem
                 Case "GC9A01", "GC9D01", "GC9107", "GC9307", "GC9203", "ILI9225", "ILI9342", "NV3007", "NV3023B", "NV3030B", "ST7735", "ST7735S", "ST7789", "ST7789V", "ILI9341", "ILI9488", "JD9853"
-                    TB_TFT_SCLK_HB_LB_B15_Text = TB_TFT_SCLK_HB_LB_B15.Text.Trim.ToUpper
                     TB_TFT_SCLK_HB_LB_B15_Text = "$define TFT_SCLK             " + TB_TFT_SCLK_HB_LB_B15.Text.Trim.ToUpper + vbCrLf
                     TB_TFT_SCLK_HB_LB_B15_Text += "$define _TFT_SCLK            _" + TB_TFT_SCLK_HB_LB_B15.Text.Trim.ToUpper + vbCrLf
                 Case "ILI9225B", "ILI9486", "NT35510"
@@ -82,7 +81,6 @@ Partial Public Class MainWindow
                     End Select
                 Case "ST7796S"
                     If CB_TFT_COM.SelectedItem = "SPI_SW" OrElse CB_TFT_COM.SelectedItem = "SPI_1" OrElse CB_TFT_COM.SelectedItem = "SPI_2" Then
-                        TB_TFT_SCLK_HB_LB_B15_Text = TB_TFT_SCLK_HB_LB_B15.Text.Trim.ToUpper
                         TB_TFT_SCLK_HB_LB_B15_Text = "$define TFT_SCLK             " + TB_TFT_SCLK_HB_LB_B15.Text.Trim.ToUpper + vbCrLf
                         TB_TFT_SCLK_HB_LB_B15_Text += "$define _TFT_SCLK            _" + TB_TFT_SCLK_HB_LB_B15.Text.Trim.ToUpper + vbCrLf
                     Else

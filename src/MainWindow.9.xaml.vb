@@ -14,11 +14,11 @@ Partial Public Class MainWindow
     Public Sub SetPAR_FSW()
         ResetTftCom()
         LB_TFT_B11_B10_B3.IsEnabled = True
-        ' Zero is Visibility.Visible. This box stays hidden in the serial layouts and must be
-        ' shown again for every parallel mode.
-        LB_TFT_B11_B10_B3.Visibility = 0
+        ' This box stays hidden in the serial layouts and must be shown again for every parallel
+        ' mode.
+        LB_TFT_B11_B10_B3.Visibility = Windows.Visibility.Visible
         LB_TFT_B4.IsEnabled = True
-        LB_TFT_B4.Visibility = 0
+        LB_TFT_B4.Visibility = Windows.Visibility.Visible
         LB_TFT_RST.Content = "TFT-RST"
         LB_TFT_CS.Content = "TFT-CS"
         LB_TFT_DC.Content = "TFT-DC"
@@ -92,7 +92,7 @@ Partial Public Class MainWindow
     Public Sub SetPAR_HSW()
         ResetTftCom()
         LB_TFT_B11_B10_B3.IsEnabled = True
-        LB_TFT_B11_B10_B3.Visibility = 0
+        LB_TFT_B11_B10_B3.Visibility = Windows.Visibility.Visible
         LB_TFT_RST.Content = "TFT-RST"
         LB_TFT_CS.Content = "TFT-CS"
         LB_TFT_DC.Content = "TFT-DC"
@@ -145,7 +145,7 @@ Partial Public Class MainWindow
     Public Sub SetPAR_LSW()
         ResetTftCom()
         LB_TFT_B11_B10_B3.IsEnabled = True
-        LB_TFT_B11_B10_B3.Visibility = 0
+        LB_TFT_B11_B10_B3.Visibility = Windows.Visibility.Visible
         LB_TFT_RST.Content = "TFT-RST"
         LB_TFT_CS.Content = "TFT-CS"
         LB_TFT_DC.Content = "TFT-DC"
