@@ -4,6 +4,8 @@ Option Infer On
 
 Imports System.IO.Ports
 Imports System.Windows
+Imports Common_Routines.Common_Routines
+Imports Common_Routines.Input_Helper
 
 Partial Public Class MainWindow
     Inherits System.Windows.Window

@@ -8,18 +8,6 @@ Imports Microsoft.Win32
 Partial Public Class MainWindow
     Inherits Window
 
-    '================================================================
-    '
-    '                       GLOBAL VARIABLES
-    '
-    '================================================================  
-#Region "GLOBAL VARIABLES"
-
-    ' FASM Include Strings
-
-    ' ILI9225B
-
-#End Region
 #Region "TEXT CHANGE HANDLERS"
 
     ' PAR 2*8 bits
